@@ -154,7 +154,7 @@ Public Class Form1
         TileType = 5
         scoreMaxDigit = 6
 
-        CurrentFolder = CurDir() + "\skin\normal"
+        CurrentFolder = CurDir() + "/skin/normal"
 
 
         '消去判定のしきい値設定
@@ -164,7 +164,7 @@ Public Class Form1
         ' MaskColor must be set before this call because every loaded picture takes its
         ' transparency from it. The call returns "0" on success, otherwise the path that was
         ' missing.
-        str = BitmapReload(CurDir() + "\skin\normal")
+        str = BitmapReload(CurDir() + "/skin/normal")
         If str <> "0" Then
             End
         End If
@@ -979,23 +979,23 @@ Public Class Form1
         End If
 
         '耀きのロード
-        If Dir(Folder & "\up_cur.bmp") = "" Then
-            Return Folder & "\up_cur.bmp"
+        If Dir(Folder & "/up_cur.bmp") = "" Then
+            Return Folder & "/up_cur.bmp"
         End If
-        If Dir(Folder & "\left_cur.bmp") = "" Then
-            Return Folder & "\left_cur.bmp"
+        If Dir(Folder & "/left_cur.bmp") = "" Then
+            Return Folder & "/left_cur.bmp"
         End If
-        If Dir(Folder & "\down_cur.bmp") = "" Then
-            Return Folder & "\down_cur.bmp"
+        If Dir(Folder & "/down_cur.bmp") = "" Then
+            Return Folder & "/down_cur.bmp"
         End If
-        If Dir(Folder & "\right_cur.bmp") = "" Then
-            Return Folder & "\right_cur.bmp"
+        If Dir(Folder & "/right_cur.bmp") = "" Then
+            Return Folder & "/right_cur.bmp"
         End If
 
-        Me.UpCurPic = New Bitmap(Folder & "\up_cur.bmp")
-        Me.LeftCurPic = New Bitmap(Folder & "\left_cur.bmp")
-        Me.DownCurPic = New Bitmap(Folder & "\down_cur.bmp")
-        Me.RightCurPic = New Bitmap(Folder & "\right_cur.bmp")
+        Me.UpCurPic = New Bitmap(Folder & "/up_cur.bmp")
+        Me.LeftCurPic = New Bitmap(Folder & "/left_cur.bmp")
+        Me.DownCurPic = New Bitmap(Folder & "/down_cur.bmp")
+        Me.RightCurPic = New Bitmap(Folder & "/right_cur.bmp")
 
         UpCurPic.MakeTransparent(MaskColor)
         DownCurPic.MakeTransparent(MaskColor)
@@ -1006,41 +1006,41 @@ Public Class Form1
         ' All six tile pictures are loaded whatever TileType is, so raising TileType later needs
         ' no reload.
         For i = 1 To MaxTileType
-            If Dir(Folder & "\tile" & CStr(i) & ".bmp") = "" Then
-                Return Folder & "\tile" & CStr(i) & ".bmp"
+            If Dir(Folder & "/tile" & CStr(i) & ".bmp") = "" Then
+                Return Folder & "/tile" & CStr(i) & ".bmp"
             End If
-            TilePic(i) = Image.FromFile(Folder & "\tile" & CStr(i) & ".bmp")
+            TilePic(i) = Image.FromFile(Folder & "/tile" & CStr(i) & ".bmp")
             TilePic(i).MakeTransparent(MaskColor)
         Next
 
         '点のロード
         For i = 0 To 9
-            If Dir(Folder & "\" & CStr(i) & ".bmp") = "" Then
-                Return Folder & "\" & CStr(i) & ".bmp"
+            If Dir(Folder & "/" & CStr(i) & ".bmp") = "" Then
+                Return Folder & "/" & CStr(i) & ".bmp"
             End If
-            NumPic(i) = Image.FromFile(Folder & "\" & CStr(i) & ".bmp")
+            NumPic(i) = Image.FromFile(Folder & "/" & CStr(i) & ".bmp")
             NumPic(i).MakeTransparent(MaskColor)
         Next
 
         '消去枠のロード
-        If Dir(Folder & "\frame.bmp") = "" Then
-            Return Folder & "\frame.bmp"
+        If Dir(Folder & "/frame.bmp") = "" Then
+            Return Folder & "/frame.bmp"
         End If
-        FramePic = New Bitmap(Folder & "\frame.bmp")
+        FramePic = New Bitmap(Folder & "/frame.bmp")
         FramePic.MakeTransparent(MaskColor)
 
         '背景のロード
-        If Dir(Folder & "\back.bmp") = "" Then
-            Return Folder & "\back.bmp"
+        If Dir(Folder & "/back.bmp") = "" Then
+            Return Folder & "/back.bmp"
         End If
         ' The background is not made transparent because it is drawn first and covers the whole
         ' buffer.
-        Back = New Bitmap(Folder & "\back.bmp")
+        Back = New Bitmap(Folder & "/back.bmp")
 
-        If Dir(Folder & "\out_frame.bmp") = "" Then
-            Return Folder & "\out_frame.bmp"
+        If Dir(Folder & "/out_frame.bmp") = "" Then
+            Return Folder & "/out_frame.bmp"
         End If
-        out_frame = New Bitmap(Folder & "\out_frame.bmp")
+        out_frame = New Bitmap(Folder & "/out_frame.bmp")
         out_frame.MakeTransparent(MaskColor)
 
         Return CStr(0)
