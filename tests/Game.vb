@@ -12,8 +12,11 @@ Module Game
         Return f
     End Function
 
+    ''' <summary>A field of Form1, or a WithEvents control, which VB keeps behind a property.</summary>
     Function GetField(f As Form1, name As String) As Object
-        Return GetType(Form1).GetField(name, Flags).GetValue(f)
+        Dim field = GetType(Form1).GetField(name, Flags)
+        If field Is Nothing Then Return GetType(Form1).GetProperty(name, Flags).GetValue(f)
+        Return field.GetValue(f)
     End Function
 
     Sub SetField(f As Form1, name As String, value As Object)
@@ -22,5 +25,42 @@ Module Game
 
     Function Run(f As Form1, name As String, ParamArray args As Object()) As Object
         Return GetType(Form1).GetMethod(name, Flags).Invoke(f, args)
+    End Function
+
+    Sub Press(f As Form1, key As Keys)
+        Run(f, "Form1_KeyDown", f, New KeyEventArgs(key))
+    End Sub
+
+    Sub Click(f As Form1, label As String, Optional times As Integer = 1)
+        For i = 1 To times
+            Run(f, label & "_Click", f, EventArgs.Empty)
+        Next
+    End Sub
+
+    Function Tiles(f As Form1) As Integer(,)
+        Return CType(GetField(f, "tile"), Integer(,))
+    End Function
+
+    ''' <summary>
+    ''' Writes play cells from one string a row (the digit is the tile kind, 0 empty), clears the
+    ''' ring and runs TileDelete, as Space does after a push.
+    ''' </summary>
+    Sub Lay(f As Form1, ParamArray rows As String())
+        Dim tile = Tiles(f)
+        Array.Clear(tile, 0, tile.Length)
+        For y = 1 To rows.Length
+            For x = 1 To rows.Length
+                tile(x, y) = Val(rows(y - 1).Chars(x - 1))
+            Next
+        Next
+        Run(f, "TileDelete")
+    End Sub
+
+    Function RowOf(f As Form1, y As Integer) As String
+        Dim tile = Tiles(f), s = ""
+        For x = 0 To CInt(GetField(f, "Row")) + 1
+            s &= tile(x, y)
+        Next
+        Return s
     End Function
 End Module
