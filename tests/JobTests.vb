@@ -22,15 +22,16 @@ Public Class JobTests
 
     <Fact>
     Sub SpaceTurnsFullRowOrColumnAndStopsAtGap()
+        Dim full = {"1234512", "2345123", "3451234", "4512345", "5123451", "1234512", "2345123"}
         Using f = Game.Start()
-            Game.Lay(f, "1234512", "2345123", "3451234", "4512345", "5123451", "1234512", "2345123")
+            Game.Lay(f, full)
             Game.Press(f, Keys.Space)
             Assert.Equal("021234510", Game.RowOf(f, 1))
             Game.Lay(f, "1203451", "2345123", "3451234", "4512345", "5123451", "1234512", "2345123")
             Game.Press(f, Keys.Space)
             Assert.Equal("001234510", Game.RowOf(f, 1))
             ' Up onto the corner, Right along the top ring, then Down faces column 1.
-            Game.Lay(f, "1234512", "2345123", "3451234", "4512345", "5123451", "1234512", "2345123")
+            Game.Lay(f, full)
             Game.Press(f, Keys.Up)
             Game.Press(f, Keys.Right)
             Game.Press(f, Keys.Down)
@@ -74,7 +75,7 @@ Public Class JobTests
     Sub NewGameDealsFreshBoardAndZeroesScore()
         Using f = Game.Start()
             For Each deal In {Sub() Game.Press(f, Keys.N), Sub() Game.Click(f, "Label3")}
-                Game.Lay(f, "0000000", "0000000", "0000000", "0000000", "0000000", "0000000", "0000000")
+                Game.Lay(f, Enumerable.Repeat("0000000", 7).ToArray())
                 Game.SetField(f, "score", 500)
                 deal()
                 Assert.Equal(0, Game.GetField(f, "score"))

@@ -4,7 +4,7 @@ Public Class StartTests
     <Fact>
     Sub LoadDealsSevenBySevenBoardFromSkinNormal()
         Using f = Game.Start()
-            Dim tile = CType(Game.GetField(f, "tile"), Integer(,))
+            Dim tile = Game.Tiles(f)
             For x = 1 To 7
                 For y = 1 To 7
                     Assert.InRange(tile(x, y), 0, 5)
