@@ -667,6 +667,7 @@ Public Class Form1
         ' The finished frame is copied in one draw, so a half-built frame is never seen.
         small_g = BackBufferPic.CreateGraphics()
         small_g.DrawImage(BackBufferImage, 0, 0)
+        small_g.Dispose()
     End Sub
 
     Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

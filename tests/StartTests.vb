@@ -13,8 +13,24 @@ Public Class StartTests
             Assert.Equal(7, Game.GetField(f, "Row"))
             Assert.Equal(5, Game.GetField(f, "TileType"))
             Assert.EndsWith("skin/normal", CStr(Game.GetField(f, "CurrentFolder")))
+            ' Each tick of timer c draws to the window through a Graphics that holds X resources.
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+            Dim pictures = XPictures()
+            For i = 1 To 20
+                Game.Run(f, "c_Tick", f, EventArgs.Empty)
+            Next
+            Assert.InRange(XPictures(), 0, pictures + 1)
         End Using
     End Sub
+
+    ''' <summary>Render pictures that the X server holds for all its clients, as xrestop counts them.</summary>
+    Private Shared Function XPictures() As Integer
+        Dim info As New Diagnostics.ProcessStartInfo("xrestop", "-b -m 1") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p = Diagnostics.Process.Start(info)
+            Return Aggregate line In p.StandardOutput.ReadToEnd().Split(CChar(vbLf)) Where line.Contains("pictures") Into Sum(CInt(line.Split(":"c)(1)))
+        End Using
+    End Function
 
     <Fact>
     Sub ProgramEndsWhenPicturesAreMissing()
