@@ -211,6 +211,7 @@ Public Class ClassBroseForFolder
 
         'ダイアログボックスを開く
         pidl = SHBrowseForFolder(m_BI)
+        Runtime.InteropServices.Marshal.FreeHGlobal(m_BI.lParam)
 
         'OK が選択されていない場合
         If pidl.Equals(IntPtr.Zero) Then

@@ -684,6 +684,8 @@ Public Class Form1
 
         BackBufferPic.Width = Me.ClientSize.Width
         BackBufferPic.Height = Me.ClientSize.Height
+        BackBufferGraphics.Dispose()
+        BackBufferImage.Dispose()
         BackBufferImage = New Bitmap(BackBufferPic.Width, BackBufferPic.Height)
         BackBufferGraphics = Graphics.FromImage(BackBufferImage)
 
