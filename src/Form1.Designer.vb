@@ -21,7 +21,7 @@ Partial Class Form1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Me.c = New System.Windows.Forms.Timer(Me.components)
+        Me.FrameTimer = New System.Windows.Forms.Timer(Me.components)
         Me.BackBufferPic = New System.Windows.Forms.PictureBox
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
@@ -56,10 +56,10 @@ Partial Class Form1
         Me.ver.SuspendLayout()
         Me.SuspendLayout()
         '
-        'c
+        'FrameTimer
         '
-        Me.c.Enabled = True
-        Me.c.Interval = 50
+        Me.FrameTimer.Enabled = True
+        Me.FrameTimer.Interval = 50
         '
         'BackBufferPic
         '
@@ -372,7 +372,7 @@ Partial Class Form1
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents c As System.Windows.Forms.Timer
+    Friend WithEvents FrameTimer As System.Windows.Forms.Timer
     Friend WithEvents BackBufferPic As System.Windows.Forms.PictureBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents config As System.Windows.Forms.GroupBox

@@ -202,11 +202,11 @@ Public Class Form1
 
         'C:ふぁんくしょん
         If e.KeyCode = Keys.C Then
-            ' Stopping the timer c freezes drawing and score counting while the config panel is
+            ' Stopping FrameTimer freezes drawing and score counting while the config panel is
             ' open, and Enter is ignored until OK restarts it.
             SetConfig()
             config.Visible = True
-            c.Enabled = False
+            FrameTimer.Enabled = False
         End If
 
         'E:終了
@@ -346,8 +346,8 @@ Public Class Form1
 
         If e.KeyCode = Keys.Enter Then
             ' The timer is off only while the config panel opened by C is showing.
-            If c.Enabled = True Then
-                c.Enabled = False
+            If FrameTimer.Enabled = True Then
+                FrameTimer.Enabled = False
                 Dim i As Integer
                 ' Labels in CheckTile run 1..MaxMarking-1, so this array covers them; index 0 is
                 ' never counted.
@@ -393,7 +393,7 @@ Public Class Form1
                         End If
                     Next
                 Next
-                c.Enabled = True
+                FrameTimer.Enabled = True
             End If
         End If
     End Sub
@@ -560,7 +560,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub c_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles c.Tick
+    Private Sub FrameTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles FrameTimer.Tick
         '点の加算
         ScoreAdd()
 
@@ -756,7 +756,7 @@ Public Class Form1
 
     Private Sub Label8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label8.Click
         config.Enabled = True
-        c.Enabled = True
+        FrameTimer.Enabled = True
         Row = CInt(set_row.Text)
         TileType = CInt(set_tiletype.Text)
         ' Label7 shows the choice it would switch to and Label15 the current setting. NullTileUse

@@ -87,7 +87,7 @@ Public Class JobTests
     <Fact>
     Sub ConfigArrowsStopAtTheirLimitsAndOkAppliesThem()
         Using f = Game.Start()
-            Dim timer = CType(Game.GetField(f, "c"), Timer)
+            Dim timer = CType(Game.GetField(f, "FrameTimer"), Timer)
             Game.Press(f, Keys.C)
             Assert.True(CType(Game.GetField(f, "config"), Control).Visible)
             Assert.False(timer.Enabled)

@@ -13,12 +13,12 @@ Public Class StartTests
             Assert.Equal(7, Game.GetField(f, "Row"))
             Assert.Equal(5, Game.GetField(f, "TileType"))
             Assert.EndsWith("skin/normal", CStr(Game.GetField(f, "CurrentFolder")))
-            ' Each tick of timer c draws to the window through a Graphics that holds X resources.
+            ' Each tick of FrameTimer draws to the window through a Graphics that holds X resources.
             GC.Collect()
             GC.WaitForPendingFinalizers()
             Dim pictures = XPictures()
             For i = 1 To 20
-                Game.Run(f, "c_Tick", f, EventArgs.Empty)
+                Game.Run(f, "FrameTimer_Tick", f, EventArgs.Empty)
             Next
             Assert.InRange(XPictures(), 0, pictures + 1)
         End Using
