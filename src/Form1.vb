@@ -35,7 +35,7 @@ Public Class Form1
     ''' is a tile kind and also its TilePic index.
     ''' </summary>
     Dim tile(MaxRow + 1, MaxRow + 1) As Integer
-    Dim TilePic(6) As Bitmap
+    Dim TilePic(MaxTileType) As Bitmap
 
     Dim TileType As Integer
     Dim TileSize As Integer
@@ -699,7 +699,7 @@ Public Class Form1
         Label1.Left = Me.ClientSize.Width - (LabelWait + Label1.Width)
         Label1.Top = Me.ClientSize.Height - (LabelWait + Label1.Height)
         Label2.Left = Me.ClientSize.Width - (LabelWait + Label1.Width)
-        Label2.Top = Me.ClientSize.Height - (MaxRow + (Label1.Height * 2))
+        Label2.Top = Me.ClientSize.Height - (LabelWait * 2 + (Label1.Height * 2))
         Label3.Left = Me.ClientSize.Width - (LabelWait + Label1.Width)
         Label3.Top = Me.ClientSize.Height - (LabelWait * 3 + (Label1.Height * 3))
 
@@ -809,8 +809,8 @@ Public Class Form1
     End Sub
 
     Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label4.Click
-        ' 20 equals MaxRow; a larger Row would index past the tile arrays.
-        If CDbl(set_row.Text) = 20 Then Exit Sub
+        ' A larger Row would index past the tile arrays.
+        If CDbl(set_row.Text) = MaxRow Then Exit Sub
         set_row.Text = CStr(CDbl(set_row.Text) + 1)
     End Sub
 
