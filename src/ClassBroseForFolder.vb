@@ -179,8 +179,6 @@ Public Class ClassBroseForFolder
     'ブラウスを実行する
     Protected Function RunDialog(ByVal hWndOwner As IntPtr) As Boolean
 
-        '新規作成ボタンを表示するかどうかのフラグ
-        Dim bNewFolderButton As Boolean = True
         Dim pidl As IntPtr          'PIDRECT
         ' SHGetPathFromIDList writes up to MAX_PATH characters, so the buffer needs at least that
         ' capacity.
@@ -198,7 +196,7 @@ Public Class ClassBroseForFolder
         m_BI.lpfn = AddressOf BrowseCallbackProc
 
         '新規作成ボタンを表示する場合
-        If m_NewFolderButton = bNewFolderButton Then
+        If m_NewFolderButton = True Then
             ' The flag bit is not set at this point, so adding it gives the same result as Or: 1 +
             ' &H40 = &H41. With False the older dialog style is used.
             m_BI.ulFlags += BIF.BIF_NEWDIALOGSTYLE

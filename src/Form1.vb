@@ -1046,6 +1046,6 @@ Public Class Form1
         out_frame = New Bitmap(Folder & "/out_frame.bmp")
         out_frame.MakeTransparent(MaskColor)
 
-        Return CStr(0)
+        Return "0"
     End Function
 End Class
